@@ -1,7 +1,10 @@
+Imports System.Runtime.InteropServices
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 ''' <summary>
 ''' COM clients create this class by this ProgID, so changing it breaks them.
+''' Created by COM clients under this ProgId; it fulfils IHistory by inheriting from it, so the
+''' overridden members are what those clients call.
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("clsPanelHistory_NET.clsPanelHistory")>
 Public Class clsPanelHistory
@@ -14,6 +17,10 @@ Inherits NET_RpsTLB.IHistory
 
     ''' <summary>
     ''' Values are raw event codes from byte 0 of a log record.
+    ''' Across the four enums, codes 0 to 112 each appear exactly once, except 32, which is in both
+    ''' eLocalOnly and eSystemTroubleONOFFID. Members without a value take the previous value plus
+    ''' one, so cEVENT_Duress is 6 and cEVENT_Burg_Tbl is 17; inserting an unvalued member shifts
+    ''' every later implicit code.
     ''' </summary>
     Private Enum eEventTypeID
         cEVENT_Burg_alm = &H0
@@ -27,6 +34,10 @@ Inherits NET_RpsTLB.IHistory
         cEVENT_Fire_alm_UnVer = &H9
         cEVENT_Fire_alm_res = &HA       '10 Decimal
         cEVENT_Panic = &HB              '11 Decimal
+        ''' <summary>
+        ''' cEVENT_Panic is 11 but its restore is 92, so an alarm and its restore are not always
+        ''' adjacent codes.
+        ''' </summary>
         cEVENT_Panic_res = &H5C
         cEVENT_Cancel = &H10            '16 Decimal
         cEVENT_Burg_Tbl = &H11          '17 Decimal
@@ -73,12 +84,21 @@ Inherits NET_RpsTLB.IHistory
         cEVENT_User_deleted = &H59            '89 Decimal
         cEVENT_Configuration_Changed = &H63   '99 Decimal
         cEVENT_Partial_close_Armed_Stay = &H61  '97 Decimal
+        ''' <summary>
+        ''' Code 32 is also cSYSTBLONOFF_Close_Armed_custom, so a lookup by code alone can match two
+        ''' enums.
+        ''' </summary>
         cEVENT_Close_Armed_Custom = &H20
         cEVENT_Partial_Close_Armed_Away = &H60  '96 Decimal
         cEVENT_Event_Log_Read = &H6E
 
     End Enum
 
+    ''' <summary>
+    ''' Implicit numbering runs cSYSTBL_AC_Fail 38 up to cSYSTBL_Batt_Low_res 52, and
+    ''' cSYSTBL_Communication_Test_Manual 55 up to cSYSTBL_Bus_Device_Tamper_res 63; codes 53 and 54
+    ''' belong to eEventTypeID.
+    ''' </summary>
     Private Enum eSystemTroubleID
         cSYSTBL_User_Emergency = &HC     '12 Decimal
         cSYSTBL_User_Fire = &HD          '13 Decimal
@@ -111,6 +131,9 @@ Inherits NET_RpsTLB.IHistory
         cSYSTBL_Bus_Device_Tamper = &H3E '62 Decimal
         cSYSTBL_Bus_Device_Tamper_res = &H3F '63 Decimal
 
+        ''' <summary>
+        ''' Counts from 66 to cSYSTBL_Chk_Failed at 77; 64 and 65 are assigned explicitly below.
+        ''' </summary>
         cSYSTBL_Bus_Device_Tbl = &H42      '66 Decimal
         cSYSTBL_Bus_Device_Tbl_res = &H43  '67 Decimal
         cSYSTBL_ROM_Fault = &H44        '68 Decimal
@@ -612,7 +635,7 @@ lLocalError:
                 If TroubleCode = 0 Then
                     lszTemp = " "
                 End If
-            Case &H55 'communication test
+            Case &H37 'communication test
                 Select Case TroubleCode
                     Case 1 : lszTemp = GetMultiString(931) '("Phone") 
                     Case 2 : lszTemp = GetMultiString(932) '("Network") 
@@ -807,18 +830,10 @@ lLocalError:
 
 
 
-        ' Only code 114 is offset by 2250, and any code not listed gets 2100 added, so event 0
-        ' becomes 2100. Select Case has no fall-through, so the Cases with no statements leave
-        ' mlEventCode as it was.
+        ' Codes 79, 84, 24, 25, 64, 94, 95, 113 and 114 are offset by 2250, and any code not
+        ' listed gets 2100 added, so event 0 becomes 2100.
         Select Case liEventCode
-            Case 79
-            Case 84
-            Case 24
-            Case 25
-            Case 64
-            Case 94
-            Case 95, 113
-            Case 114
+            Case 79, 84, 24, 25, 64, 94, 95, 113, 114
                 mlEventCode = liEventCode + 2250
             Case Else
                 mlEventCode = liEventCode + 2100
@@ -896,9 +911,11 @@ lLocalError:
 
     Private Sub Class_Initialize_Renamed()
         InitApplicationVariables()
-    End Sub
+    End Sub 'Class_Initialized Function
     ''' <summary>
     ''' InitApplicationVariables runs before any property is used.
+    ''' InitApplicationVariables runs once for every new instance, after the base constructor has
+    ''' finished.
     ''' </summary>
     Public Sub New()
         MyBase.New() : Class_Initialize_Renamed()
@@ -907,6 +924,10 @@ lLocalError:
     Private Sub Class_Terminate_Renamed()
         On Error Resume Next
         gString = Nothing
+    End Sub
+    Protected Overrides Sub Finalize()
+        Class_Terminate_Renamed()
+        MyBase.Finalize()
     End Sub
 
     ''' <summary>
@@ -956,6 +977,10 @@ lLocalError:
         End With
     End Function
 
+    ''' <summary>
+    ''' Not an override, so it is reachable only through a clsPanelHistory reference, not through
+    ''' IHistory.
+    ''' </summary>
     Public Property PanelVersion() As String 'firmware revision
         Get
             PanelVersion = mszPanelVersion

@@ -96,4 +96,31 @@ Module modRegistry
 	Private Declare Function RegEnumKeyEx Lib "advapi32.dll"  Alias "RegEnumKeyExA"(ByVal hKey As Integer, ByVal dwIndex As Integer, ByVal lpName As String, ByRef lpcbName As Integer, ByVal lpReserved As Integer, ByVal lpClass As String, ByRef lpcbClass As Integer, ByRef lpftLastWriteTime As Object) As Integer
 	Private Declare Function RegEnumValue Lib "advapi32.dll"  Alias "RegEnumValueA"(ByVal hKey As Integer, ByVal dwIndex As Integer, ByVal lpValueName As String, ByRef lpcbValueName As Integer, ByVal lpReserved As Integer, ByRef lpType As Integer, ByRef lpData As Object, ByRef lpcbData As Integer) As Integer
 
+	'--------------------------------------------------------
+	' Returns the string value Key of HKEY_LOCAL_MACHINE\LOCAL_MACHINE_PATH\App\Section, or
+	' DefaultValue where the key or the value is missing.
+	'--------------------------------------------------------
+	Public Function ReadFromRegistry(ByVal App As String, ByVal Section As String, ByVal Key As String, ByVal DefaultValue As String) As String
+		Dim lKey As Microsoft.Win32.RegistryKey
+
+		ReadFromRegistry = DefaultValue
+		lKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(LOCAL_MACHINE_PATH & App & "\" & Section)
+		If Not lKey Is Nothing Then
+			ReadFromRegistry = CStr(lKey.GetValue(Key, DefaultValue))
+			lKey.Close()
+		End If
+	End Function
+
+	'--------------------------------------------------------
+	' Stores Value as a string in Key of HKEY_LOCAL_MACHINE\LOCAL_MACHINE_PATH\App\Section,
+	' creating the key where needed.
+	'--------------------------------------------------------
+	Public Sub WriteToRegistry(ByVal App As String, ByVal Section As String, ByVal Key As String, ByVal Value As String)
+		Dim lKey As Microsoft.Win32.RegistryKey
+
+		lKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(LOCAL_MACHINE_PATH & App & "\" & Section)
+		lKey.SetValue(Key, Value, Microsoft.Win32.RegistryValueKind.String)
+		lKey.Close()
+	End Sub
+
 End Module
