@@ -925,6 +925,7 @@ lLocalError:
         On Error Resume Next
         gString = Nothing
     End Sub
+
     Protected Overrides Sub Finalize()
         Class_Terminate_Renamed()
         MyBase.Finalize()

@@ -4,9 +4,9 @@ Namespace MSCAL
 
     <System.Runtime.InteropServices.ProgId("MSCAL.Calendar")>
     Public Class Calendar
-        Public Property Year As Integer = Today.Year
-        Public Property Month As Integer = Today.Month
-        Public Property Day As Integer = Today.Day
+        Public Property Year As Integer
+        Public Property Month As Integer
+        Public Property Day As Integer
 
         Public ReadOnly Property Value As Date
             Get
