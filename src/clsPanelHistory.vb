@@ -350,7 +350,7 @@ Inherits NET_RpsTLB.IHistory
 
 ' On error the generic text 400 is returned.
 lLocalError:
-            Return GetMultiString(400)
+            EventText = GetMultiString(400)
             With gErrObj
                 .Add(Err.Number.ToString(), , , , Today, TimeOfDay, , mcMODULE_NAME, "[Get]EventText()", , , , , gWarningLevel)
                 .AddlText = "Event Type ID = " & CInt(etid)
@@ -961,7 +961,7 @@ lLocalError:
         ' Parts compare as numbers, so "2.10" has minor 10, not 1.
         If Convert.ToDouble(MajorVersoin) < 3 Then
 
-            If Convert.ToDouble(MinorVersion) < 9 Then
+            If Convert.ToDouble(MajorVersoin) < 2 Or Convert.ToDouble(MinorVersion) < 9 Then
                 CheckRevision = False
             End If
         End If

@@ -111,6 +111,12 @@ Module modGlobal
 		'Initialize the MultiString
 		gString = New NET_MultiString.clsMultiString
 		
+		' Created, with its error file, before the warning level is read, so that the handler
+		' below can report a failed read. WarningLevel is copied from gWarningLevel once read.
+		gErrObj = New ErrorObject.clsErrorObject
+		gErrObj.AppErrorFile = "History.err"
+		gErrObj.FileSection = "History"
+		
 		'***** Warning Level *****
 		gWarningLevel = CShort(NET_HEZ200.modRegistry.ReadFromRegistry(VIPER_EXE, "Setup", "WarningLevel", "-1"))
 		' A missing key comes back as the "-1" default. It is replaced by 5 and written back, so
@@ -120,16 +126,11 @@ Module modGlobal
 			gWarningLevel = 5
 		End If
 		
-		' Created after the warning level is read because WarningLevel is copied from
-		' gWarningLevel.
-		gErrObj = New ErrorObject.clsErrorObject
 		gErrObj.AppName = Microsoft.VisualBasic.Compatibility.VB6.GetEXEName
 		' Version is built as major.minor.build from the executing assembly's file version, e.g.
 		' 2.1.30.
 		gErrObj.AppVersion = CStr(System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileMajorPart) & "." & CStr(System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileMinorPart) & "." & CStr(System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileBuildPart)
 		gErrObj.WarningLevel = gWarningLevel
-		gErrObj.AppErrorFile = "History.err"
-		gErrObj.FileSection = "History"
 		'***********************************
 		
 		InitApplicationVariables = SUCCESS
@@ -292,21 +293,24 @@ ErrHandler:
 	Public Function ReplaceVariable(ByVal Text As String, ByVal VariableName As String, ByVal VariableValue As String) As String
 		Dim TextString, InstrString, strText As String
 		Dim Location As Short
+		Dim Start As Short = 1
 		
 		On Error GoTo ErrHandler
 		
 		TextString = Text 'assume that the text will not change
 		
-		' Repeats until no "%name%" is left, so every occurrence is replaced, not only the first.
+		' Repeats until no "%name%" is left past the last value put in, so every occurrence is
+		' replaced, not only the first.
 		Do 
 			InstrString = "%" & VariableName & "%"
-			Location = InStr(TextString, InstrString)
+			Location = InStr(Start, TextString, InstrString)
 			If Location > 0 Then
 				' Mid starts past the placeholder, i.e. past the name plus its two "%" signs. For
 				' "A%X%B" with name "X": Location is 2, the kept head is "A" and the tail starts
 				' at 2 + 1 + 2 = 5, giving "A" & value & "B".
 				strText = Mid(TextString, 1, Location - 1) & VariableValue & Mid(TextString, Location + Len(VariableName) + 2)
 				TextString = strText
+				Start = Location + Len(VariableValue)
 			End If
 		Loop While Location > 0
 		
