@@ -932,8 +932,8 @@ lLocalError:
     End Sub
 
     ''' <summary>
-    ''' Returns False only when the major part is below 3 and the minor part below 9: "2.8" and "2"
-    ''' give False, while "2.9", "2.10" and "3.0" give True. An empty revision gives True, and a
+    ''' Returns False when the major part is below 2, or below 3 with the minor part below 9: "1.9",
+    ''' "2.8" and "2" give False, while "2.9", "2.10" and "3.0" give True. An empty revision gives True, and a
     ''' part that is not a number raises, so the handler returns False.
     ''' </summary>
     Private Function CheckRevision(ByVal szRevision As String) As Boolean
