@@ -176,7 +176,7 @@ Inherits NET_RpsTLB.IHistory
         cSYSTBLONOFF_Open_Remote = &H25
         cSYSTBLONOFF_Partial_Close_Armed = &H62       '98 Decimal
         cSYSTBLONOFF_Close_Armed_custom = &H20        '32 Decimal
-        cSYSTBLONOFF_Opening_By_Gaurd_Code = &H4F     '79 Decimal
+        cSYSTBLONOFF_Opening_By_Guard_Code = &H4F     '79 Decimal
     End Enum
 
     Private mszPanelGUID As String
@@ -254,7 +254,7 @@ Inherits NET_RpsTLB.IHistory
                 Case eSystemTroubleONOFFID.cSYSTBLONOFF_Open_Remote : EventText = GetMultiString(842)
                 Case eSystemTroubleONOFFID.cSYSTBLONOFF_Partial_Close_Armed : EventText = GetMultiString(843)
                 Case eSystemTroubleONOFFID.cSYSTBLONOFF_Close_Armed_custom : EventText = GetMultiString(899)
-                Case eSystemTroubleONOFFID.cSYSTBLONOFF_Opening_By_Gaurd_Code : EventText = GetMultiString(919)
+                Case eSystemTroubleONOFFID.cSYSTBLONOFF_Opening_By_Guard_Code : EventText = GetMultiString(919)
 
                     ' ****** System Trouble Table ******
                     ' ***********************************
@@ -948,20 +948,20 @@ lLocalError:
 
             ' Only the first two parts are read, so "2.8.5" is treated as 2.8.
             szParts = szRevision.Split(".")
-            Dim MajorVersoin, MinorVersion As String
+            Dim MajorVersion, MinorVersion As String
             If szParts.Length > 1 Then
-                MajorVersoin = (szParts(0))
+                MajorVersion = (szParts(0))
                 MinorVersion = (szParts(1))
             Else
-                MajorVersoin = (szRevision)
+                MajorVersion = (szRevision)
                 MinorVersion = CStr(0)
             End If
 
 
         ' Parts compare as numbers, so "2.10" has minor 10, not 1.
-        If Convert.ToDouble(MajorVersoin) < 3 Then
+        If Convert.ToDouble(MajorVersion) < 3 Then
 
-            If Convert.ToDouble(MajorVersoin) < 2 Or Convert.ToDouble(MinorVersion) < 9 Then
+            If Convert.ToDouble(MajorVersion) < 2 Or Convert.ToDouble(MinorVersion) < 9 Then
                 CheckRevision = False
             End If
         End If
