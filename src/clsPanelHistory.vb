@@ -752,10 +752,10 @@ lLocalError:
 
         Dim lByEvent0 As Object
         Dim lByEvent1 As Object
-        Dim lByMonth As Object
-        Dim lByDay As Object
-        Dim lByHourMins As Object
-        Dim lbyStatus As Object
+        Dim lByRoutes As Object
+        Dim lBySeconds As Object
+        Dim lByStatus As Object
+        Dim lbyYear As Object
 
         ' CreateObject raises if the MSCAL.Calendar COM class is not registered, which makes every
         ' record fail.
@@ -772,12 +772,12 @@ lLocalError:
         ' 5.
         lByEvent0 = Hex(Item(2))
         lByEvent1 = Hex(Item(3))
-        lByMonth = Hex(Item(4))
-        lByDay = Hex(Item(5))
-        lByHourMins = Hex(Item(6))
+        lByRoutes = Hex(Item(4))
+        lBySeconds = Hex(Item(5))
+        lByStatus = Hex(Item(6))
         ' Byte 7 is a year offset from 2004, so a value of 20 gives 2024 and years run from 2004
         ' to 2259.
-        lbyStatus = Item(7)
+        lbyYear = Item(7)
 
         ' Example: bytes 2-5 = &H35, &HA9, &H72, &H05 give month 3, day 11, hour 10, minute 23,
         ' second 5, route 0 and route 2.
@@ -801,20 +801,20 @@ lLocalError:
         liHour = CShort(ShiftIR(CShort(("&h" & lByEvent1) And &H7CS), 2))
 
         'to get year
-        lYear = CShort(Val(lbyStatus) + 2004)
+        lYear = CShort(Val(lbyYear) + 2004)
 
         'to get minutes
         liMinute = CShort(ShiftIR(CShort(ShiftIL(CShort("&h" & lByEvent1), 8) + Item(4) And &H3F0S), 4))
 
         'to get seconds
-        lSec = CShort(("&h" & lByDay) And &H3FS)
-        lStatus = CShort(ShiftIR(CShort(("&h" & lByHourMins) And &HF0S), 4) * 100 + CShort(("&h" & lByHourMins) And &HFS) * 10)
+        lSec = CShort(("&h" & lBySeconds) And &H3FS)
+        lStatus = CShort(ShiftIR(CShort(("&h" & lByStatus) And &HF0S), 4) * 100 + CShort(("&h" & lByStatus) And &HFS) * 10)
 
         'to get transmit route0
-        ltransmitstatus = CShort(ShiftIR(CShort(("&h" & lByMonth) And &HCS), 2))
+        ltransmitstatus = CShort(ShiftIR(CShort(("&h" & lByRoutes) And &HCS), 2))
 
         'to get transmit route1
-        ltransmitstatus1 = CShort(("&h" & lByMonth) And &H3S)
+        ltransmitstatus1 = CShort(("&h" & lByRoutes) And &H3S)
 
         lcalDate.Year = lYear
         lcalDate.Month = liMonth
