@@ -909,7 +909,7 @@ lLocalError:
         End With
     End Sub
 
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
         InitApplicationVariables()
     End Sub 'Class_Initialized Function
     ''' <summary>
@@ -918,16 +918,17 @@ lLocalError:
     ''' finished.
     ''' </summary>
     Public Sub New()
-        MyBase.New() : Class_Initialize_Renamed()
+        MyBase.New()
+        Class_Initialize()
     End Sub
 
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         On Error Resume Next
         gString = Nothing
     End Sub
 
     Protected Overrides Sub Finalize()
-        Class_Terminate_Renamed()
+        Class_Terminate()
         MyBase.Finalize()
     End Sub
 
