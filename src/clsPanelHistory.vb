@@ -449,13 +449,13 @@ lLocalError:
 
                     ' A failed record raises and jumps to the handler, so the remaining records
                     ' are neither translated nor saved.
-                    If lTranslatedCode <> 0 Then Err.Raise(-2147211503)
+                    If lTranslatedCode <> 0 Then Err.Raise(ERR_HISTORYTRANSLATE)
 
                     ' ClientCallback must have been set through SetCallBack before this property
                     ' is assigned.
                     lTranslatedCode = ClientCallback.DSHistorySaveNET(Me)
 
-                    If lTranslatedCode <> 0 Then Err.Raise(-2147211504)
+                    If lTranslatedCode <> 0 Then Err.Raise(ERR_HISTORYSAVEFAILURE)
                 Next
 
             End If
@@ -801,7 +801,7 @@ lLocalError:
         liHour = CShort(ShiftIR(CShort(("&h" & lByEvent1) And &H7CS), 2))
 
         'to get year
-        lYear = CShort(Val(lbyYear) + 2004)
+        lYear = CShort(Val(lbyYear) + YEAR_OFFSET)
 
         'to get minutes
         liMinute = CShort(ShiftIR(CShort(ShiftIL(CShort("&h" & lByEvent1), 8) + Item(4) And &H3F0S), 4))
