@@ -35,11 +35,11 @@ Module modRegistry
 
 	'Constants ----------------------------------------------
         ' Supported Registry Keys
-    Public Const HKEY_CLASSES_ROOT As Integer = &H80000000
     ''' <summary>
     ''' These are the predefined Windows root key handles; as hex literals above &amp;H7FFFFFFF they
     ''' are negative Integers, passed unchanged as lKey.
     ''' </summary>
+    Public Const HKEY_CLASSES_ROOT As Integer = &H80000000
     Public Const HKEY_CURRENT_CONFIG As Integer = &H80000005
     Public Const HKEY_CURRENT_USER As Integer = &H80000001
     Public Const HKEY_DYN_DATA As Integer = &H80000006
@@ -48,10 +48,10 @@ Module modRegistry
     Public Const HKEY_USERS As Integer = &H80000003
 
     'Return Values
-    Private Const REG_BINARY As Short = 3
     ''' <summary>
     ''' Windows registry value type codes, given in dwType and returned in lpType.
     ''' </summary>
+    Private Const REG_BINARY As Short = 3
     Private Const REG_DWORD As Short = 4
     Private Const REG_SZ As Short = 1
     Private Const REG_MULTI_SZ As Short = 7
@@ -69,11 +69,11 @@ Module modRegistry
 
 	
 	'Functions ----------------------------------------------
-	Private Declare Function RegCreateKey Lib "advapi32.dll"  Alias "RegCreateKeyA"(ByVal lKey As Integer, ByVal lpSubKey As String, ByRef phkResult As Integer) As Integer
 	''' <summary>
 	''' The A aliases are the ANSI entry points, so strings are converted to and from the system
 	''' code page.
 	''' </summary>
+	Private Declare Function RegCreateKey Lib "advapi32.dll"  Alias "RegCreateKeyA"(ByVal lKey As Integer, ByVal lpSubKey As String, ByRef phkResult As Integer) As Integer
 	Private Declare Function RegDeleteKey Lib "advapi32.dll"  Alias "RegDeleteKeyA"(ByVal lKey As Integer, ByVal lpSubKey As String) As Integer
 	Private Declare Function RegOpenKey Lib "advapi32.dll"  Alias "RegOpenKeyA"(ByVal lKey As Integer, ByVal lpSubKey As String, ByRef phkResult As Integer) As Integer
 	''' <summary>
