@@ -90,8 +90,8 @@ Module modGlobal
 	''' flags is an Object passed by reference, which interop marshals as a pointer to a VARIANT by
 	''' default.
 	''' </summary>
-	Public Declare Function BitPack0 Lib "Qpro32.dll" (ByRef flags As Object, ByVal Bit As Integer, ByVal numbits As Integer, ByVal newbits As Integer) As Integer 'UPGRADE_WARNING: Structure 'flags' may require marshalling attributes to be passed as an argument in this Declare statement. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="c429C3A5-5D47-4CD9-8F51-74A1616405DC"'
-	Public Declare Function BitUnPack0 Lib "Qpro32.dll" (ByRef flags As Object, ByVal Bit As Integer, ByVal numbits As Integer) As Integer 'UPGRADE_WARNING: Structure 'flags' may require marshalling attributes to be passed as an argument in this Declare statement. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="c429C3A5-5D47-4CD9-8F51-74A1616405DC"'
+	Public Declare Function BitPack0 Lib "Qpro32.dll" (ByRef flags As Object, ByVal Bit As Integer, ByVal numbits As Integer, ByVal newbits As Integer) As Integer
+	Public Declare Function BitUnPack0 Lib "Qpro32.dll" (ByRef flags As Object, ByVal Bit As Integer, ByVal numbits As Integer) As Integer
 	
 	''' <summary>
 	''' Module-level Public fields have one copy per process, shared by every class here, and read
