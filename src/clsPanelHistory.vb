@@ -881,7 +881,7 @@ lLocalError:
 
 lLocalError:
         ' A nonzero result makes EventBuffer stop the record loop.
-        TranslateLogEvent = CInt(Err.Number.ToString)
+        TranslateLogEvent = Err.Number
         With gErrObj
             .Add(Err.Number.ToString(), , , , Today, TimeOfDay, , mcMODULE_NAME, "TranslateLogEvent", , , , , gWarningLevel)
             .AddlText = ""

@@ -141,7 +141,7 @@ ExitProc:
 		
 ErrHandler: 
 		' Returns the error number instead of SUCCESS so the caller can tell what failed.
-		InitApplicationVariables = CInt(Err.Number.ToString)
+		InitApplicationVariables = Err.Number
 		
 		With gErrObj
 			.Add(Err.Number.ToString, , , , Today, TimeOfDay, , mcMODULE_NAME, "InitApplicationVariables()", , , , , gWarningLevel)
